@@ -5,10 +5,9 @@
 Public Class CHOUNNAT
     Protected wordList As New Hashtable
     ''' <summary>
-    ''' This is a relative path, so it is resolved against the current directory at construction
-    ''' time.
+    ''' The word list in the current directory at construction time.
     ''' </summary>
-    Private filename As String = "chounnatfiles\\chounnatwordlist.dat"
+    Private filename As String = System.Environment.CurrentDirectory & "\chounnatfiles\chounnatwordlist.dat"
 #Region "Constructor"
 
     Public Sub New()

@@ -1,3 +1,9 @@
+''' <summary>
+''' Byte results of the collations besides 0, 1 and 2.
+''' </summary>
+Public Enum ERROR_RETURN As Byte
+    Not_Number = 4
+End Enum
 Public Class NumberCollation
     Private numberSet() As Char = {"0"c, "1"c, "2"c, "3"c, "4"c, "5"c, "6"c, "7"c, "8"c, "9"c}
 
