@@ -270,11 +270,11 @@ Public Shared Sub main()
                 ElseIf collate.collateNumber(CType(array1(numsortby), String), CType(array2(numsortby), String), FORMAT.Bit) = 2 Then
                     comp = 2
                 Else
-                    If numthenby > 0 Then
-                        If collate.collateNumber(CType(array1(numsortby), String), CType(array2(numsortby), String), FORMAT.Bit) = 1 Then
-                            comp = 1
-                        ElseIf collate.collateNumber(CType(array1(numsortby), String), CType(array2(numsortby), String), FORMAT.Bit) = 2 Then
-                            comp = 2
+                    If numthenby >= 0 Then
+                        If collate.collateNumber(CType(array1(numthenby), String), CType(array2(numthenby), String), FORMAT.Bit) = 1 Then
+                            comp = 11
+                        ElseIf collate.collateNumber(CType(array1(numthenby), String), CType(array2(numthenby), String), FORMAT.Bit) = 2 Then
+                            comp = 22
                         Else
                             comp = 0
                         End If
