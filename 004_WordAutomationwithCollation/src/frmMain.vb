@@ -44,11 +44,36 @@ Partial Public Class frmMain
         Return False
     End Function
 
+    '# Read the selected paragraphs, leaving out the first when the list has a header row
+    Private Function getStringArray(ByRef orgiParagraph As String) As String()
+        orgiParagraph = wsel.Text
+        Dim paragraphs() As String = orgiParagraph.TrimEnd(ENTER_BREAK).Split(ENTER_BREAK)
+        If rbHeaderRow.Checked Then
+            Dim withoutHeader(paragraphs.Length - 2) As String
+            Array.Copy(paragraphs, 1, withoutHeader, 0, withoutHeader.Length)
+            Return withoutHeader
+        End If
+        Return paragraphs
+    End Function
+
+    '# Write the sorted paragraphs back over the selection, the header first and the paragraph marks as they were
+    Private Sub showResult(ByVal strArray() As String, ByVal orgiParagraph As String)
+        Dim paragraphs As String = orgiParagraph.TrimEnd(ENTER_BREAK)
+        Dim result As String = ""
+        If rbHeaderRow.Checked Then
+            result = paragraphs.Split(ENTER_BREAK)(0) & ENTER_BREAK
+        End If
+        If rbDescending.Checked Then
+            Array.Reverse(strArray)
+        End If
+        wsel.Text = result & String.Join(ENTER_BREAK, strArray) & orgiParagraph.Substring(paragraphs.Length)
+    End Sub
+
     '#Check if the string array contains all numbers
     Private Function areNumbers(ByRef strArray() As String) As Boolean
         Dim i As Integer = 0
         Dim con As Boolean = True
-        While i < strArray.Length - 1 And con
+        While i < strArray.Length And con
 
             Dim j As Integer = 0
             While j < strArray(i).Length() And con
@@ -311,6 +336,15 @@ Partial Public Class frmMain
 
         End Try
     End Sub
+
+    '#Check that there is a selection to sort
+    Private Function isSelectCorrect(ByVal sel As Word.Selection) As Boolean
+        If sel.Type = Word.WdSelectionType.wdSelectionIP Then
+            MsgBox("Please select the paragraphs or the table rows to sort.", MsgBoxStyle.Exclamation, "Khmer Sort Utility...")
+            Return False
+        End If
+        Return True
+    End Function
 
     '#Load form
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
