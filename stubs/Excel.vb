@@ -24,6 +24,8 @@ Namespace Microsoft.Office.Interop.Excel
 
     <ProgId("Excel.Application")>
     Public Class Application
+        Public ReadOnly Property Name As String = "Microsoft Excel"
+        Public ReadOnly Property CommandBars As New Microsoft.Office.Core.CommandBars
         Private ReadOnly book As Workbook
 
         Public Sub New()

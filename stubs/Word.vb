@@ -17,6 +17,8 @@ Namespace Microsoft.Office.Interop.Word
 
     <ProgId("Word.Application")>
     Public Class Application
+        Public ReadOnly Property Name As String = "Microsoft Word"
+        Public ReadOnly Property CommandBars As New Microsoft.Office.Core.CommandBars
         Public ReadOnly Property ActiveDocument As Document
 
         Public Sub New()
