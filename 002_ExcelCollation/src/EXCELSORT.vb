@@ -146,7 +146,8 @@ Public Shared Sub main()
                 MsgBox("Please select type before sorting process.", 48, "ElreRio...")
             End If
         End If
-        list = Nothing
+        list = New Collection
+        m = 0
     End Sub
 
     Private Function getinitdatafromExcel() As Collection
