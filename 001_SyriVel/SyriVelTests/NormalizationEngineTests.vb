@@ -17,4 +17,14 @@ Public Class NormalizationEngineTests
         ' PO with another subscript stays a consonant cluster.
         Assert.Equal(ChrW(&H1796) & ChrW(&H17D2) & ChrW(&H179A), engine.Normalize(ChrW(&H1796) & ChrW(&H17D2) & ChrW(&H179A)))
     End Sub
+
+    <Fact>
+    Public Sub ReaderSkipsALineOfSpacesAndReadsOn()
+        Dim path As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(path, {"1780 0", "   ", "17B6 3"})
+        Using boxes As New MessageBoxes
+            Assert.Equal(3, CInt(New SyriVel.ReaderEngine(path).getUnicodeType(&H17B6)))
+            Assert.Empty(boxes.Shown)
+        End Using
+    End Sub
 End Class

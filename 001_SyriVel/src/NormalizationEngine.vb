@@ -328,7 +328,7 @@ Public Class NormalizationEngine
             Do
 
                 builffer = reader.ReadLine
-                If builffer <> "" Then
+                If Trim(builffer) <> "" Then
                     If builffer.Substring(0, 1) = "#" Then
                         'this is comment
                     Else 'not a comment

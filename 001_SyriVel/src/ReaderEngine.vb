@@ -25,7 +25,7 @@ Public Class ReaderEngine
             dataContainer = ""
             Do
                 dataContainer = reader.ReadLine
-                If (dataContainer <> "") Then
+                If (Trim(dataContainer) <> "") Then
                     If dataContainer.Substring(0, 1) = "#" Then
                         'this is comment
                     Else
