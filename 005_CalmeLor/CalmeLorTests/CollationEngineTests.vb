@@ -53,6 +53,9 @@ Public Class CollationEngineTests
     Public Sub CollateNumberComparesValuesAndRefusesOtherText()
         Assert.Equal(1, CInt(engine.collateNumber(ChrW(&H17E1) & ChrW(&H17E0), ChrW(&H17E2), FORMAT.INUMBER)))
         Assert.Equal(CInt(ERROR_RETURN.Not_Number), CInt(engine.collateNumber(ChrW(&H17E1), KAA, FORMAT.INUMBER)))
+        ' A sign alone and two decimal points pass the character filter but are no number.
+        Assert.Equal(CInt(ERROR_RETURN.Not_Number), CInt(engine.collateNumber("-", ChrW(&H17E1), FORMAT.INUMBER)))
+        Assert.Equal(CInt(ERROR_RETURN.Not_Number), CInt(engine.collateNumber(ChrW(&H17E1), ChrW(&H17E1) & "." & ChrW(&H17E2) & "." & ChrW(&H17E3), FORMAT.INUMBER)))
     End Sub
 
     <Fact>

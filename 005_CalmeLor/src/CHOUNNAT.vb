@@ -32,7 +32,7 @@ Public Class CHOUNNAT
             _myLine = ""
             Do
                 _myLine = _streamReader.ReadLine
-                If _myLine <> "" Then
+                If Trim(_myLine) <> "" Then
                     ' Empty lines and lines starting with # are skipped.
                     If _myLine.Substring(0, 1) <> "#" Then
                         _myLine = Trim(_myLine)
@@ -65,7 +65,9 @@ Public Class CHOUNNAT
 
             MsgBox(exc.ToString, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Khmer Collation...")
         End Try
-        _streamReader.Close()
+        If _streamReader IsNot Nothing Then
+            _streamReader.Close()
+        End If
 
     End Sub
 #End Region

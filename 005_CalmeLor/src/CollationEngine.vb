@@ -36,9 +36,9 @@ Public Class CollationEngine
     ''' </summary>
     Public Function collateNumber(ByVal str1 As String, ByVal str2 As String, ByVal format As FORMAT) As Byte
         Dim numberCollation As New NumberCollation
-        ' With = rather than Is, an empty string counts as Nothing too, so an empty or missing
-        ' first argument sorts first.
-        If (str1 Is Nothing And str2 Is Nothing) Then Return 0
+        ' With = rather than Is, an empty string counts as Nothing too, so two of them are equal
+        ' and an empty or missing first argument sorts first.
+        If (str1 = Nothing And str2 = Nothing) Then Return 0
         If (str1 = Nothing) Then Return 2
         If (str2 = Nothing) Then Return 1
         Dim result As Byte = numberCollation.collate(str1, str2, format)
@@ -57,7 +57,7 @@ Public Class CollationEngine
     ''' 2 if the string1 is less than the string 2</returns>
     ''' <remarks>st1 et str2 ont ete normalises</remarks>
     Public Function collateString(ByVal str1 As String, ByVal str2 As String) As Byte
-        If (str1 Is Nothing And str2 Is Nothing) Then Return 0
+        If (str1 = Nothing And str2 = Nothing) Then Return 0
         If (str1 = Nothing) Then Return 2
         If (str2 = Nothing) Then Return 1
 
@@ -83,7 +83,7 @@ Public Class CollationEngine
     ''' </summary>
     Public Function collateStringWithNormalizedOutput(ByRef str1 As String, ByRef str2 As String) As Byte
 
-        If (str1 Is Nothing And str2 Is Nothing) Then Return 0
+        If (str1 = Nothing And str2 = Nothing) Then Return 0
         If (str1 = Nothing) Then Return 2
         If (str2 = Nothing) Then Return 1
 
@@ -103,7 +103,7 @@ Public Class CollationEngine
     End Function
 
     Public Function collateChounnatRule(ByVal str1 As String, ByVal str2 As String) As Byte
-        If (str1 Is Nothing And str2 Is Nothing) Then Return 0
+        If (str1 = Nothing And str2 = Nothing) Then Return 0
         If (str1 = Nothing) Then Return 2
         If (str2 = Nothing) Then Return 1
 
@@ -119,7 +119,7 @@ Public Class CollationEngine
     ''' Uses the table from CollationSequence.dat only, without the word list.
     ''' </summary>
     Public Function collateGeneralRule(ByVal str1 As String, ByVal str2 As String) As Byte
-        If (str1 Is Nothing And str2 Is Nothing) Then Return 0
+        If (str1 = Nothing And str2 = Nothing) Then Return 0
         If (str1 = Nothing) Then Return 2
         If (str2 = Nothing) Then Return 1
 
@@ -130,7 +130,7 @@ Public Class CollationEngine
     End Function
 
     Public Function collateChounnatRuleWithNormalisedOutput(ByRef str1 As String, ByRef str2 As String) As Byte
-        If (str1 Is Nothing And str2 Is Nothing) Then Return 0
+        If (str1 = Nothing And str2 = Nothing) Then Return 0
         If (str1 = Nothing) Then Return 2
         If (str2 = Nothing) Then Return 1
 
@@ -143,7 +143,7 @@ Public Class CollationEngine
     End Function
 
     Public Function collateGeneralRuleWithNormalisedOutput(ByRef str1 As String, ByRef str2 As String) As Byte
-        If (str1 Is Nothing And str2 Is Nothing) Then Return 0
+        If (str1 = Nothing And str2 = Nothing) Then Return 0
         If (str1 = Nothing) Then Return 2
         If (str2 = Nothing) Then Return 1
 

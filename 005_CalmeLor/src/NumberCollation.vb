@@ -72,8 +72,11 @@ Public Class NumberCollation
         If (tmp2 = "") Then
             Return 4
         End If
-        ' CDbl parses with the current culture, so how "1,5" is read depends on its decimal
-        ' separator.
+        ' A sign alone or two decimal points is no number either. CDbl parses with the current
+        ' culture, so how "1,5" is read depends on its decimal separator.
+        If Not IsNumeric(tmp1) Or Not IsNumeric(tmp2) Then
+            Return 4
+        End If
         Dim dtmp1 As Double = CDbl(tmp1)
         Dim dtmp2 As Double = CDbl(tmp2)
         If (dtmp1 = dtmp2) Then Return 0
