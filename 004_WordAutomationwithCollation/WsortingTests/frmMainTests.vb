@@ -43,4 +43,14 @@ Public Class frmMainTests
         after = sortDocument(after.Item1, "cmbSortBy=Column 1")
         Assert.Equal({"ការ" & vbTab & "២", "ក្រុង" & vbTab & "១", "ខ្មែរ" & vbTab & "១០"}, after.Item1)
     End Sub
+
+    <Fact>
+    Public Sub TableSortRefusesAColumnOutsideTheTableOrNotANumber()
+        Dim table() As String = {"ខ្មែរ" & vbTab & "១០", "ការ" & vbTab & "២"}
+        For Each choices In {({"cmbSortBy=Column 3", "cmbType=Number"}), ({"cmbSortBy=Column x", "cmbType=Text"})}
+            Dim after = sortDocument(table, choices)
+            Assert.Equal("Please check the column number and try again!", after.Item2)
+            Assert.Equal(table, after.Item1)
+        Next
+    End Sub
 End Class

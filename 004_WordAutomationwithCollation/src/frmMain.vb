@@ -122,6 +122,7 @@ Partial Public Class frmMain
                         End If
                     Case Else
                         MsgBox("The rule selected is not available", MsgBoxStyle.Exclamation, "Khmer Sort Utility...")
+                        Return False
 
                 End Select
 
@@ -157,11 +158,12 @@ Partial Public Class frmMain
             ' takes.
             intColNum = Me.getColunmNumber() - 1
 
-            If intColNum = -1 Then
+            If intColNum < 0 Then
                 Me.Close()
+                Return False
 
             Else
-                sortTable(arrString, intColNum, tbl.Rows.Count(), tbl.Columns.Count())
+                If Not sortTable(arrString, intColNum, tbl.Rows.Count(), tbl.Columns.Count()) Then Return False
 
                 If rbAscending.Checked Then
                     showTableAscending(arrString, tbl)
@@ -211,7 +213,7 @@ Partial Public Class frmMain
 
             ' Only the sort-by column is checked for numbers, one row at a time. On the first
             ' failure the array is left partly filled, and the caller must not use it.
-            If cmbType.Text = "Number" And Not isNumber(tbl.Cell(i, intColNum).Range.Text().Remove(tbl.Cell(i, intColNum).Range.Text().Length() - 2, 2)) Then
+            If cmbType.Text = "Number" AndAlso intColNum <> -1 AndAlso Not isNumber(tbl.Cell(i, intColNum).Range.Text().Remove(tbl.Cell(i, intColNum).Range.Text().Length() - 2, 2)) Then
                 Return False
             End If
 
@@ -235,9 +237,9 @@ Partial Public Class frmMain
 
         str = cmbSortBy.Text()
         ' Takes the text after the first space, so "Column 3" gives 3. Without a space, IndexOf
-        ' returns -1 and the whole text is parsed.
+        ' returns -1 and the whole text is parsed. Text that is no whole number gives 0.
         str = str.Substring(str.IndexOf(" ") + 1)
-        intI = CShort(str)
+        Integer.TryParse(str, intI)
         ' The valid range is 1 to the number of columns in the selection. Returning -1 tells the
         ' caller the choice was rejected after the message was shown.
         If intI < 1 OrElse intI > wsel.Columns.Count() Then
@@ -251,7 +253,7 @@ Partial Public Class frmMain
     End Function
 
     '# Sort 2 dimesion Array
-    Private Sub sortTable(ByVal strArray(,) As String, ByVal colNum As Integer, ByVal rowSize As Integer, ByVal colSize As Integer)
+    Private Function sortTable(ByVal strArray(,) As String, ByVal colNum As Integer, ByVal rowSize As Integer, ByVal colSize As Integer) As Boolean
         Dim strRules As String
 
         Dim strType As String = cmbType.Text()
@@ -275,6 +277,7 @@ Partial Public Class frmMain
                         End If
                     Case Else
                         MsgBox("The rule selected is not available", MsgBoxStyle.Information, "Khmer Sort Utility...")
+                        Return False
 
                 End Select
 
@@ -284,9 +287,10 @@ Partial Public Class frmMain
 
             Case Else
                 MsgBox("The type selected is not available", MsgBoxStyle.Information, "Khmer Sort Utility...")
-
+                Return False
         End Select
-    End Sub
+        Return True
+    End Function
 
     '# Show result of Table sorting Ascending order
     Private Sub showTableAscending(ByRef strArray(,) As String, ByRef tbl As Word.Table)
