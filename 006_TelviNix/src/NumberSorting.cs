@@ -144,7 +144,7 @@ namespace TelviNix{
 		private void quickSortMultiDimensionArray(ref string[,] strArray, int i, int j, short colNum, int rowSize, int colSize) {
 			int k=0;
 			while (i<j) {
-				this.placeMultiDimensionArray(ref strArray, i, j, ref k, colNum, rowSize, colSize);
+				if (!this.placeMultiDimensionArray(ref strArray, i, j, ref k, colNum, rowSize, colSize)) return;
 				if (j-k>k-i) {
 					this.quickSortMultiDimensionArray(ref strArray, i, k-1, colNum, rowSize, colSize);
 					i=k+1;
