@@ -6,13 +6,13 @@ Public Class NormalizationEngine
     ''' <summary>
     ''' 10 by 10, with one row and one column per TerminatorGraphInfo type. TERM has no entry.
     ''' </summary>
-    Private terminatorGraph(9, 9) As Boolean
+    Private terminatorGraph(TerminatorGraphInfo.SIZE - 1, TerminatorGraphInfo.SIZE - 1) As Boolean
     Private eng As Engine
     ''' <summary>
     ''' Indexed by KhmerTypeset values up to OTHERS (20). Types not set in initializeTypeMapping
     ''' keep 0, the consonant row.
     ''' </summary>
-    Private typeMapp(20) As Byte
+    Private typeMapp(KhmerTypeset.OTHERS) As Byte
     Private Shared terminatorFile As String = ""
 
     Public Sub New()
@@ -190,7 +190,7 @@ Public Class NormalizationEngine
     End Sub
 
     Private Function typeMapping(ByVal type As Byte) As Byte
-        Return typeMapp(CInt(type))
+        Return typeMapp(type)
     End Function
 
     ''' <summary>

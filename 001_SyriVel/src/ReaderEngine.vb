@@ -14,11 +14,8 @@ Public Class ReaderEngine
 
         dico = New DictData
         Dim modelUnicode As Integer = 0
-        Dim code As Integer = 0
         Dim reader As StreamReader
         Dim modelType As Byte = 0
-        Dim cpt As Integer
-        cpt = 1
 
         Try
             reader = System.IO.File.OpenText(fileName)
@@ -41,7 +38,6 @@ Public Class ReaderEngine
                 End If
 
 
-                cpt += 1
             Loop While (dataContainer IsNot Nothing)
 
         Catch e1 As ArgumentException
