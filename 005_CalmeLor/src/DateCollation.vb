@@ -18,7 +18,7 @@ Public Class DateCollation
     Public Function collate(ByVal str1 As String, ByVal str2 As String, ByVal format As FORMAT) As Byte
         Dim date1() As Integer = getYearMonthDay(str1, format)
         Dim date2() As Integer = getYearMonthDay(str2, format)
-        If (date1 Is Nothing Or date2 Is Nothing) Then Return 4
+        If (date1 Is Nothing Or date2 Is Nothing) Then Return ERROR_RETURN.Not_Number
         For i As Integer = 0 To 2
             If (date1(i) > date2(i)) Then Return 1
             If (date1(i) < date2(i)) Then Return 2

@@ -22,7 +22,7 @@ Public Class NumberCollation
     ''' <remarks></remarks>
     Private Function getNumberString(ByVal str As String, ByVal format As FORMAT) As String
 
-        Dim i, chini As Integer
+        Dim i, digit As Integer
         Dim tmp As String = ""
         For i = 0 To str.Length - 1
             Select Case str(i)
@@ -44,9 +44,9 @@ Public Class NumberCollation
                     tmp = tmp + ADDITION
                 Case Else
                     ' A negative offset or one above 9 means the character is not a Khmer digit.
-                    chini = AscW(str(i)) - KeyConstant.ZERO
-                    If (chini >= 0) And (chini <= (KeyConstant.NINE - KeyConstant.ZERO)) Then
-                        tmp = tmp + numberSet(chini)
+                    digit = AscW(str(i)) - KeyConstant.ZERO
+                    If (digit >= 0) And (digit <= (KeyConstant.NINE - KeyConstant.ZERO)) Then
+                        tmp = tmp + numberSet(digit)
                     Else
                         Return ""
                     End If
@@ -65,17 +65,17 @@ Public Class NumberCollation
 
         ' An empty input also produces "" and so returns 4.
         If (tmp1 = "") Then
-            Return 4
+            Return ERROR_RETURN.Not_Number
         End If
         tmp2 = getNumberString(str2, format)
 
         If (tmp2 = "") Then
-            Return 4
+            Return ERROR_RETURN.Not_Number
         End If
         ' A sign alone or two decimal points is no number either. CDbl parses with the current
         ' culture, so how "1,5" is read depends on its decimal separator.
         If Not IsNumeric(tmp1) Or Not IsNumeric(tmp2) Then
-            Return 4
+            Return ERROR_RETURN.Not_Number
         End If
         Dim dtmp1 As Double = CDbl(tmp1)
         Dim dtmp2 As Double = CDbl(tmp2)
