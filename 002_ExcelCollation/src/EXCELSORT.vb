@@ -38,15 +38,15 @@ Public Shared Sub main()
     Private list As New Collection
     Private temp() As String
     Private stadd As String
-    Private b As Boolean = False
+    Private wholeColumn As Boolean = False
     Private j, i, countSelected As Int32
-    Private m As Int32 = 0
+    Private cellIndex As Int32 = 0
     Private strow, stcol As Int32
     Private frmcheck As New Checking
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         If cmbSortby.Text = "" Then
-            MsgBox("Please select the column number and rule before sorting.", 48, "ElreRio...")
+            MsgBox("Please select the column number and rule before sorting.", MsgBoxStyle.Exclamation, "ElreRio...")
         Else
             If Not cmbType1.Text = "" Then
                 Dim temparr As Collection = Me.getinitdatafromExcel
@@ -66,26 +66,24 @@ Public Shared Sub main()
                     numThenby = Val(cmbThenby.Text.Substring(7).Trim)
                 End If
                 'firsttype
-                firsttype = 2
-                ' 2 is Desc in both SortType and ThenType. The enums start at 1 so that these
-                ' plain bytes match them.
-                secondtype = 2
+                firsttype = SortType.Desc
+                secondtype = ThenType.Desc
                 If optAsc1.Checked Then
-                    firsttype = 1
+                    firsttype = SortType.Asc
                 End If
                 If optAsc2.Checked Then
-                    secondtype = 1
+                    secondtype = ThenType.Asc
                 End If
 
                 'sort
                 Select Case cmbType1.Text
                     Case "Text"
                         If cmbRule.Text = "" Then
-                            MsgBox("Please select the column number and rule before sorting.", 48, "ElreRio...")
+                            MsgBox("Please select the column number and rule before sorting.", MsgBoxStyle.Exclamation, "ElreRio...")
                         Else
                             Select Case cmbRule.Text
                                 Case "Chounnat Dictionary"
-                                    If b Then
+                                    If wholeColumn Then
                                         Dim objchounnat As New ChounnatAndRule
                                         temp = getdatawholecolumn()
                                         objchounnat.sort(temp)
@@ -97,7 +95,7 @@ Public Shared Sub main()
                                         writeResult(temparr)
                                     End If
                                 Case "PAN Rule"
-                                    If b Then
+                                    If wholeColumn Then
                                         Dim objpan As New GeneralRule
                                         temp = getdatawholecolumn()
                                         objpan.sort(temp)
@@ -108,14 +106,14 @@ Public Shared Sub main()
                                     End If
                             End Select
                             frmcheck.Close()
-                            MsgBox("Document has Sort Completely!", 64, "ElreRio...")
+                            MsgBox("Document has Sort Completely!", MsgBoxStyle.Information, "ElreRio...")
                             Me.Close()
                         End If
                     Case "Number"
                         If cmbRule.Text = "" Then
-                            MsgBox("Please select the column number and rule before sorting.", 48, "ElreRio...")
+                            MsgBox("Please select the column number and rule before sorting.", MsgBoxStyle.Exclamation, "ElreRio...")
                         Else
-                            If b Then
+                            If wholeColumn Then
                                 Dim objNumber As New NumberSorting
                                 temp = getdatawholecolumn()
                                 checkNumber(temp)
@@ -138,16 +136,16 @@ Public Shared Sub main()
                                 writeResult(temparr)
                             End If
                             frmcheck.Close()
-                            MsgBox("Document has Sort Completely!", 64, "ElreRio...")
+                            MsgBox("Document has Sort Completely!", MsgBoxStyle.Information, "ElreRio...")
                             Me.Close()
                         End If
                 End Select
             Else
-                MsgBox("Please select type before sorting process.", 48, "ElreRio...")
+                MsgBox("Please select type before sorting process.", MsgBoxStyle.Exclamation, "ElreRio...")
             End If
         End If
         list = New Collection
-        m = 0
+        cellIndex = 0
     End Sub
 
     Private Function getinitdatafromExcel() As Collection
@@ -158,38 +156,38 @@ Public Shared Sub main()
         If countSelected < 65536 Then
             If strow > 1 Then
                 i = 0
-                While m < countSelected
+                While cellIndex < countSelected
                     Dim strarray(stcol - 1) As String
                     For j = 0 To stcol - 1
                         ' Cells(k) on a multi-column range counts across each row before moving
-                        ' down. With 3 columns, cells 1 to 3 make row 1 and cell 4 starts row 2. m
-                        ' therefore counts cells, not rows, and each row array gets stcol values.
-                        rng = xlsheet.Range(stadd).Cells(m + 1)
+                        ' down. With 3 columns, cells 1 to 3 make row 1 and cell 4 starts row 2.
+                        ' cellIndex therefore counts cells, not rows, and each row array gets stcol
+                        ' values.
+                        rng = xlsheet.Range(stadd).Cells(cellIndex + 1)
                         ' Text is the displayed, formatted value, and it is later written back
                         ' through Value. Formulas and number formats in the range become plain
                         ' text.
-                        Dim a As String = rng.Text
-                        strarray(j) = a.Trim
-                        m += 1
+                        strarray(j) = rng.Text.Trim
+                        cellIndex += 1
                     Next
                     list.Add(strarray)
                 End While
             Else
                 frmcheck.Close()
-                MsgBox("Excel collation found no valid records to sort.", 16, "ElreRio...")
+                MsgBox("Excel collation found no valid records to sort.", MsgBoxStyle.Critical, "ElreRio...")
                 xlapp = Nothing
                 End
             End If
         Else
             ' Form load rejects more than 65536 cells, so this whole-column path is reached only
             ' when exactly 65536 cells are selected.
-            b = True
+            wholeColumn = True
         End If
 
         'check click in Excel file
-        If b = False And list.Count = 0 Then
+        If wholeColumn = False And list.Count = 0 Then
             frmcheck.Close()
-            MsgBox("Excel collation found no valid records to sort.", 16, "ElreRio...")
+            MsgBox("Excel collation found no valid records to sort.", MsgBoxStyle.Critical, "ElreRio...")
             End
         End If
 
@@ -197,20 +195,20 @@ Public Shared Sub main()
     End Function
 
     Public Sub writeResult(ByRef col As Collection)
-        m = 0
+        cellIndex = 0
         ' The whole selection is cleared first, then refilled in the same row-major cell order
         ' used when reading. One pass over col fills countSelected cells, because every row holds
         ' stcol values.
         xlapp.Range(stadd).ClearContents()
 
         If col.Count <> 0 Then
-            While m < countSelected
+            While cellIndex < countSelected
                 For i = 1 To col.Count
                     Dim str() As String = CType(col.Item(i), String())
                     For j = 0 To stcol - 1
-                        rng = xlsheet.Range(stadd).Cells(m + 1)
+                        rng = xlsheet.Range(stadd).Cells(cellIndex + 1)
                         rng.Value = str(j)
-                        m += 1
+                        cellIndex += 1
                     Next
                 Next
             End While
@@ -228,15 +226,15 @@ Public Shared Sub main()
         Dim comp As Byte
         Select Case ruletype
             Case Rule.chounnat
-                If collate.collateChounnatRule(CType(array1(numsortby), String), CType(array2(numsortby), String)) = 1 Then
+                If collate.collateChounnatRule(array1(numsortby), array2(numsortby)) = 1 Then
                     comp = 1
-                ElseIf collate.collateChounnatRule(CType(array1(numsortby), String), CType(array2(numsortby), String)) = 2 Then
+                ElseIf collate.collateChounnatRule(array1(numsortby), array2(numsortby)) = 2 Then
                     comp = 2
                 Else
                     If numthenby >= 0 Then
-                        If collate.collateChounnatRule(CType(array1(numthenby), String), CType(array2(numthenby), String)) = 1 Then
+                        If collate.collateChounnatRule(array1(numthenby), array2(numthenby)) = 1 Then
                             comp = 11
-                        ElseIf collate.collateChounnatRule(CType(array1(numthenby), String), CType(array2(numthenby), String)) = 2 Then
+                        ElseIf collate.collateChounnatRule(array1(numthenby), array2(numthenby)) = 2 Then
                             comp = 22
                         Else
                             comp = 0
@@ -247,15 +245,15 @@ Public Shared Sub main()
                 End If
 
             Case Rule.PAN
-                If collate.collateGeneralRule(CType(array1(numsortby), String), CType(array2(numsortby), String)) = 1 Then
+                If collate.collateGeneralRule(array1(numsortby), array2(numsortby)) = 1 Then
                     comp = 1
-                ElseIf collate.collateGeneralRule(CType(array1(numsortby), String), CType(array2(numsortby), String)) = 2 Then
+                ElseIf collate.collateGeneralRule(array1(numsortby), array2(numsortby)) = 2 Then
                     comp = 2
                 Else
                     If numthenby >= 0 Then
-                        If collate.collateGeneralRule(CType(array1(numthenby), String), CType(array2(numthenby), String)) = 1 Then
+                        If collate.collateGeneralRule(array1(numthenby), array2(numthenby)) = 1 Then
                             comp = 11
-                        ElseIf collate.collateGeneralRule(CType(array1(numthenby), String), CType(array2(numthenby), String)) = 2 Then
+                        ElseIf collate.collateGeneralRule(array1(numthenby), array2(numthenby)) = 2 Then
                             comp = 22
                         Else
                             comp = 0
@@ -266,15 +264,15 @@ Public Shared Sub main()
                 End If
 
             Case Rule.Number 'number
-                If collate.collateNumber(CType(array1(numsortby), String), CType(array2(numsortby), String), FORMAT.Bit) = 1 Then
+                If collate.collateNumber(array1(numsortby), array2(numsortby), FORMAT.Bit) = 1 Then
                     comp = 1
-                ElseIf collate.collateNumber(CType(array1(numsortby), String), CType(array2(numsortby), String), FORMAT.Bit) = 2 Then
+                ElseIf collate.collateNumber(array1(numsortby), array2(numsortby), FORMAT.Bit) = 2 Then
                     comp = 2
                 Else
                     If numthenby >= 0 Then
-                        If collate.collateNumber(CType(array1(numthenby), String), CType(array2(numthenby), String), FORMAT.Bit) = 1 Then
+                        If collate.collateNumber(array1(numthenby), array2(numthenby), FORMAT.Bit) = 1 Then
                             comp = 11
-                        ElseIf collate.collateNumber(CType(array1(numthenby), String), CType(array2(numthenby), String), FORMAT.Bit) = 2 Then
+                        ElseIf collate.collateNumber(array1(numthenby), array2(numthenby), FORMAT.Bit) = 2 Then
                             comp = 22
                         Else
                             comp = 0
@@ -329,7 +327,7 @@ Public Shared Sub main()
                     col.Add(strarray0)
                     ' Collection indexes start at 1, matching index = 1 and the loop starting at
                     ' 2.
-                    list.Remove((index))
+                    list.Remove(index)
                 End While
             Case EXCELSORT.SortType.Desc
                 While list.Count > 0
@@ -355,7 +353,7 @@ Public Shared Sub main()
                         End If
                     Next
                     col.Add(strarray1)
-                    list.Remove((index))
+                    list.Remove(index)
                 End While
         End Select
         sortarray = col
@@ -371,9 +369,9 @@ Public Shared Sub main()
         For i = 0 To getarray.Length - 1
             For j = 0 To getarray(i).Length - 1
                 col = AscW(getarray(i).Chars(j))
-                If col <> 6112 And col <> 6113 And col <> 6114 And col <> 6115 And col <> 6116 And col <> 6117 And col <> 6118 And col <> 6119 And col <> 6120 And col <> 6121 Then
+                If col <> KeyConstant.ZERO And col <> KeyConstant.ONE And col <> KeyConstant.TWO And col <> KeyConstant.THREE And col <> KeyConstant.FOUR And col <> KeyConstant.FIVE And col <> KeyConstant.SIX And col <> KeyConstant.SEVEN And col <> KeyConstant.EIGHT And col <> KeyConstant.NINE Then
                     frmcheck.Close()
-                    MsgBox("Invalid data for sorting number. Please remove it and try again!", 48, "ElreRio...")
+                    MsgBox("Invalid data for sorting number. Please remove it and try again!", MsgBoxStyle.Exclamation, "ElreRio...")
                     xlapp = Nothing
                     End
                 End If
@@ -383,7 +381,7 @@ Public Shared Sub main()
 
     Private Function getdatawholecolumn() As String()
         i = 0
-        Dim startip() As String
+        Dim cellTexts() As String
         If stcol = 1 Then
             ' Find "*" visits only non-empty cells. FindNext wraps around the range, so the loop
             ' stops when it comes back to the first address. Empty cells are skipped, and the
@@ -393,21 +391,21 @@ Public Shared Sub main()
                 Dim firstAddress As String = rng.Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1) 'remember the address of 1st cell found
                 Do
                     If Not rng.Text Is Nothing Then
-                        ReDim Preserve startip(i)
-                        startip(i) = rng.Text.Trim
+                        ReDim Preserve cellTexts(i)
+                        cellTexts(i) = rng.Text.Trim
                         i = i + 1
                         rng = xlsheet.Range(stadd).FindNext(rng)
                     End If
                 Loop Until rng.Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1) = firstAddress Or rng Is Nothing
             End If
         End If
-        ' No non-empty cell, or more than one column, leaves startip unset and ends the program.
-        If startip Is Nothing Then
+        ' No non-empty cell, or more than one column, leaves cellTexts unset and ends the program.
+        If cellTexts Is Nothing Then
             frmcheck.Close()
-            MsgBox("Excel collation found no valid records to sort.", 16, "ElreRio...")
+            MsgBox("Excel collation found no valid records to sort.", MsgBoxStyle.Critical, "ElreRio...")
             End
         End If
-        Return startip
+        Return cellTexts
     End Function
 
     Private Sub writedatawholecolumn(ByVal getarr() As String, ByVal sort As SortType)
@@ -422,13 +420,13 @@ Public Shared Sub main()
             Else
                 i = getarr.Length - 1
                 While getarr Is Nothing = False And i >= 0
-                    ' m is still 0 here because the whole-column path never runs the row-reading
-                    ' loop. The reversed array is written from the first cell down. In both
-                    ' directions the cleared cells past getarr.Length stay empty.
-                    myrng = xlsheet.Range(stadd).Cells(m + 1)
+                    ' cellIndex is still 0 here because the whole-column path never runs the
+                    ' row-reading loop. The reversed array is written from the first cell down. In
+                    ' both directions the cleared cells past getarr.Length stay empty.
+                    myrng = xlsheet.Range(stadd).Cells(cellIndex + 1)
                     myrng.Value = getarr(i)
                     i = i - 1
-                    m += 1
+                    cellIndex += 1
                 End While
             End If
         End If
@@ -443,7 +441,7 @@ Public Shared Sub main()
             xlsheet = book.ActiveSheet
         Catch ex As Exception
             xlapp = Nothing
-            MsgBox("Microsoft Excel Application not found!", 16, "ElreRio...")
+            MsgBox("Microsoft Excel Application not found!", MsgBoxStyle.Critical, "ElreRio...")
             End
         End Try
     End Sub
@@ -460,7 +458,7 @@ Public Shared Sub main()
             countSelected = xlsheet.Cells.Areas.Application.Selection.Count
             strow = xlsheet.Cells.Areas.Application.Selection.rows.count
         Catch
-            MsgBox("The type of selection is invalid.", 16, "ElreRio...")
+            MsgBox("The type of selection is invalid.", MsgBoxStyle.Critical, "ElreRio...")
             xlapp = Nothing
             End
         End Try
@@ -468,11 +466,11 @@ Public Shared Sub main()
         If countSelected > 1 And strow > 1 Then
             If countSelected > 65536 Then
                 MsgBox("Excel Khmer unicode Sorting support only 65536 records." & vbNewLine _
-                      & "Please process with the number of recommendation.", 16, "ElreRio...")
+                      & "Please process with the number of recommendation.", MsgBoxStyle.Critical, "ElreRio...")
                 xlapp = Nothing
                 End
             Else
-                MsgBox("Please do not click anywhere in Excel document during process. Otherwise, the application will get risk.", 64, "ElreRio...")
+                MsgBox("Please do not click anywhere in Excel document during process. Otherwise, the application will get risk.", MsgBoxStyle.Information, "ElreRio...")
                 stadd = xlsheet.Cells.Areas.Application.Selection.Address
                 stcol = xlsheet.Cells.Areas.Application.Selection.columns.count
                 ' With one column there is nothing to break ties with, so the Then-by group is
@@ -491,7 +489,7 @@ Public Shared Sub main()
                 End If
             End If
         Else
-            MsgBox("Excel Khmer Unicode Sorting found no valid records to sort.", 64, "ElreRio...")
+            MsgBox("Excel Khmer Unicode Sorting found no valid records to sort.", MsgBoxStyle.Information, "ElreRio...")
             xlapp = Nothing
             GC.Collect()
             End
