@@ -79,7 +79,7 @@ Partial Public Class frmMain
             While j < strArray(i).Length() And con
 
                 ' Uses the same digit test as isNumber, applied to each entry of the array.
-                If (strArray(i)(j) <> ChrW(6112) AndAlso strArray(i)(j) <> ChrW(6113) AndAlso strArray(i)(j) <> ChrW(6114) AndAlso strArray(i)(j) <> ChrW(6115) AndAlso strArray(i)(j) <> ChrW(6116) AndAlso strArray(i)(j) <> ChrW(6117) AndAlso strArray(i)(j) <> ChrW(6118) AndAlso strArray(i)(j) <> ChrW(6119) AndAlso strArray(i)(j) <> ChrW(6120) AndAlso strArray(i)(j) <> ChrW(6121)) Then
+                If (strArray(i)(j) <> ChrW(KeyConstant.ZERO) AndAlso strArray(i)(j) <> ChrW(KeyConstant.ONE) AndAlso strArray(i)(j) <> ChrW(KeyConstant.TWO) AndAlso strArray(i)(j) <> ChrW(KeyConstant.THREE) AndAlso strArray(i)(j) <> ChrW(KeyConstant.FOUR) AndAlso strArray(i)(j) <> ChrW(KeyConstant.FIVE) AndAlso strArray(i)(j) <> ChrW(KeyConstant.SIX) AndAlso strArray(i)(j) <> ChrW(KeyConstant.SEVEN) AndAlso strArray(i)(j) <> ChrW(KeyConstant.EIGHT) AndAlso strArray(i)(j) <> ChrW(KeyConstant.NINE)) Then
                     con = False
                     Return False
 
@@ -189,9 +189,9 @@ Partial Public Class frmMain
         While i < str.Length() And con
 
 
-            ' Every character must be one of the ten consecutive code points 6112 to 6121. An
-            ' empty string has no character that can fail, so it counts as a number.
-            If (str.Chars(i) <> ChrW(6112) AndAlso str.Chars(i) <> ChrW(6113) AndAlso str.Chars(i) <> ChrW(6114) AndAlso str.Chars(i) <> ChrW(6115) AndAlso str.Chars(i) <> ChrW(6116) AndAlso str.Chars(i) <> ChrW(6117) AndAlso str.Chars(i) <> ChrW(6118) AndAlso str.Chars(i) <> ChrW(6119) AndAlso str.Chars(i) <> ChrW(6120) AndAlso str.Chars(i) <> ChrW(6121)) Then
+            ' Every character must be one of the ten Khmer digits. An empty string has no
+            ' character that can fail, so it counts as a number.
+            If (str.Chars(i) <> ChrW(KeyConstant.ZERO) AndAlso str.Chars(i) <> ChrW(KeyConstant.ONE) AndAlso str.Chars(i) <> ChrW(KeyConstant.TWO) AndAlso str.Chars(i) <> ChrW(KeyConstant.THREE) AndAlso str.Chars(i) <> ChrW(KeyConstant.FOUR) AndAlso str.Chars(i) <> ChrW(KeyConstant.FIVE) AndAlso str.Chars(i) <> ChrW(KeyConstant.SIX) AndAlso str.Chars(i) <> ChrW(KeyConstant.SEVEN) AndAlso str.Chars(i) <> ChrW(KeyConstant.EIGHT) AndAlso str.Chars(i) <> ChrW(KeyConstant.NINE)) Then
 
                 con = False
                 Return False
