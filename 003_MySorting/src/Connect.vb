@@ -32,9 +32,6 @@ Partial Public Class Connect
 	ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnConnection
 		applicationObject = application
 		addInInstance = addInInst
-
-		applicationObject = application
-		addInInstance = addInInst
 		' The host raises OnStartupComplete only for add-ins loaded at startup, so when loaded
 		' later this calls it directly to finish setup.
 		If connectMode <> Extensibility.ext_ConnectMode.ext_cm_Startup Then
