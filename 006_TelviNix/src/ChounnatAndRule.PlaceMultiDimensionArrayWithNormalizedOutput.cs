@@ -7,7 +7,6 @@ namespace TelviNix {
 		private object placeMultiDimensionArrayWithNormalizedOutput(ref string[,] strArray, int i, int j, ref int k, int colNum, int rowSize, int colSize) {
 			int l=i+1;
 			k=j;
-			object objRet=null;
 			while (l<=k) {
 				while (colEng.collateStringWithNormalizedOutput(ref strArray[k, colNum], ref strArray[i, colNum])==1) {  //higher
 					k=k-1;
@@ -26,7 +25,7 @@ namespace TelviNix {
 				}
 			}//End while
 			exchangeRow(ref strArray, i, k, rowSize, colSize);
-			return objRet;
+			return null;
 		}//Place
 	}
 }

@@ -81,7 +81,6 @@ public partial class ChounnatAndRule:SortingEngine {
 		private object place (ref string[] strArray, int i, int j, ref int k)
 		{
 			int l=0;
-			object objRet=null;
 			byte colResult;
 			string strTemp="";
 			// The first element, strArray[i], is the pivot. l scans upward from just after it and
@@ -121,7 +120,7 @@ public partial class ChounnatAndRule:SortingEngine {
 			strTemp = strArray[i];
 			strArray[i] = strArray[k];
 			strArray[k] = strTemp;
-			return objRet;
+			return null;
 		}//Place
 
 		/// <summary> This method invokes the quick sorted method that provides
@@ -188,7 +187,6 @@ public partial class ChounnatAndRule:SortingEngine {
 		private object placeWithNormalisedOutput (ref string[] strArray, int i, int j, ref int k)
 		{
 			int l=0;
-			object objRet=null;
 			byte colResult;
 			string strTemp="";
 			l=i+1;
@@ -221,7 +219,7 @@ public partial class ChounnatAndRule:SortingEngine {
 			strTemp = strArray[i];
 			strArray[i] = strArray[k];
 			strArray[k] = strTemp;
-			return objRet;
+			return null;
 		}//Place
 
 		/// <summary>
@@ -264,7 +262,6 @@ public partial class ChounnatAndRule:SortingEngine {
 		private object placeMultiDimensionArray(ref string[,] strArray, int i, int j, ref int k, int colNum, int rowSize, int colSize) {
 			int l=i+1;
 			k=j;
-			object objRet=null;
 			while (l<=k) {
 				// Comparisons in the row sorts are not added to number.
 				while (colEng.collateString(strArray[k, colNum], strArray[i, colNum])==1) {  //higher
@@ -288,7 +285,7 @@ public partial class ChounnatAndRule:SortingEngine {
 			}//End while
 			// This places the pivot row in its final position k.
 			exchangeRow(ref strArray, i, k, rowSize, colSize);
-			return objRet;
+			return null;
 		}//Place
 
 		/// <summary>
@@ -297,13 +294,12 @@ public partial class ChounnatAndRule:SortingEngine {
 		/// </summary>
 		private object exchangeRow(ref string[,] strArray, int k, int l, int rowSize, int colSize) {
 			int i=0;
-			object objRet=null;
 			for (i=0; i<=colSize-1; i++) {
 				string strTemp = strArray[k, i];
 				strArray[k, i] = strArray[l, i];
 				strArray[l, i] = strTemp;
 			}
-			return objRet;
+			return null;
 		}//Exchange
 
 

@@ -85,7 +85,6 @@ namespace TelviNix {
 		/// </returns>
 		private object place(ref string[] strArray, int i, int j, ref int k) {
 			int l=0;
-			object objRet=null;
 			byte colResult;
 			string strTemp="";
 			// The pivot is strArray[i]. l starts after it and k starts at the end of the range.
@@ -124,7 +123,7 @@ namespace TelviNix {
 			strTemp = strArray[i];
 			strArray[i] = strArray[k];
 			strArray[k] = strTemp;
-			return objRet;
+			return null;
 		}//Place
 		
 		
@@ -196,7 +195,6 @@ namespace TelviNix {
 		/// </returns>
 		private object placeWithNormalisedOutput(ref string[] strArray, int i, int j, ref int k) {
 			int l=0;
-			object objRet=null;
 			byte colResult;
 			string strTemp="";
 			l=i+1;
@@ -229,7 +227,7 @@ namespace TelviNix {
 			strTemp = strArray[i];
 			strArray[i] = strArray[k];
 			strArray[k] = strTemp;
-			return objRet;
+			return null;
 		}//Place
 		
 		/// <summary>
@@ -323,7 +321,6 @@ namespace TelviNix {
 		private object placeMultiDimensionArray(ref string[,] strArray, int i, int j, ref int k, int colNum, int rowSize, int colSize) {
 			int l=i+1;
 			k=j;
-			object objRet=null;
 			while (l<=k) {
 				// Compares made while sorting rows are not added to number.
 				while (colEng.collateGeneralRule(strArray[k, colNum], strArray[i, colNum])==1) {  //higher
@@ -347,7 +344,7 @@ namespace TelviNix {
 			}//End while
 			// The pivot row is moved to row k, its final position.
 			exchangeRow(ref strArray, i, k, rowSize, colSize);
-			return objRet;
+			return null;
 		}//Place
 
 		/// <summary>
@@ -356,13 +353,12 @@ namespace TelviNix {
 		/// </summary>
 		private object exchangeRow(ref string[,] strArray, int k, int l, int rowSize, int colSize) {
 			int i=0;
-			object objRet=null;
 			for (i=0; i<=colSize-1; i++) {
 				string strTemp = strArray[k, i];
 				strArray[k, i] = strArray[l, i];
 				strArray[l, i] = strTemp;
 			}
-			return objRet;
+			return null;
 		}//Exchange
 		
 		/// <summary>

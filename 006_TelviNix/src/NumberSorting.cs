@@ -72,7 +72,6 @@ namespace TelviNix{
 		/// </returns>
 		private object place(ref string[] strArray, int i, int j, ref int k) {
 			int l=0;
-			object objRet=null;
 			byte colResult;
 			string strTemp="";
 			// strArray[i] is the pivot for this range.
@@ -110,7 +109,7 @@ namespace TelviNix{
 			strTemp = strArray[i];
 			strArray[i] = strArray[k];
 			strArray[k] = strTemp;
-			return objRet;
+			return null;
 		}//Place
 
 		/// <summary>
@@ -225,13 +224,12 @@ namespace TelviNix{
 		/// </summary>
 		private object exchangeRow(ref string[,] strArray, int k, int l, int rowSize, int colSize) {
 			int i=0;
-			object objRet=null;
 			for (i=0; i<=colSize-1; i++) {
 				string strTemp = strArray[k, i];
 				strArray[k, i] = strArray[l, i];
 				strArray[l, i] = strTemp;
 			}
-			return objRet;
+			return null;
 		}//Exchange
 	}
 }

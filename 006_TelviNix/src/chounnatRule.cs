@@ -79,7 +79,6 @@ namespace TelviNix {
 		private object place (ref string[] strArray, int i, int j, ref int k)
 		{
 			int l=0;
-			object objRet=null;
 			byte colResult;
 			string strTemp="";
 			// strArray[i] is the pivot, so the upward scan starts one place after it.
@@ -118,7 +117,7 @@ namespace TelviNix {
 			strTemp = strArray[i];
 			strArray[i] = strArray[k];
 			strArray[k] = strTemp;
-			return objRet;
+			return null;
 		}//Place
 
 		/// <summary>
@@ -184,7 +183,6 @@ namespace TelviNix {
 		private object placeWithNormalisedOutput (ref string[] strArray, int i, int j, ref int k)
 		{
 			int l=0;
-			object objRet=null;
 			byte colResult;
 			string strTemp="";
 			l=i+1;
@@ -216,7 +214,7 @@ namespace TelviNix {
 			strTemp = strArray[i];
 			strArray[i] = strArray[k];
 			strArray[k] = strTemp;
-			return objRet;
+			return null;
 		}//Place
 
 		/// <summary>
@@ -259,7 +257,6 @@ namespace TelviNix {
 		private object placeMultiDimensionArray(ref string[,] strArray, int i, int j, ref int k, int colNum, int rowSize, int colSize) {
 			int l=i+1;
 			k=j;
-			object objRet=null;
 			while (l<=k) {
 				// Row comparisons are not counted in number.
 				while (colEng.collateChounnatRule(strArray[k, colNum], strArray[i, colNum])==1) {  //higher
@@ -282,7 +279,7 @@ namespace TelviNix {
 			}//End while
 			// The pivot row moves into its final slot k.
 			exchangeRow(ref strArray, i, k, rowSize, colSize);
-			return objRet;
+			return null;
 		}//Place
 
 		/// <summary>
@@ -291,13 +288,12 @@ namespace TelviNix {
 		/// </summary>
 		private object exchangeRow(ref string[,] strArray, int k, int l, int rowSize, int colSize) {
 			int i=0;
-			object objRet=null;
 			for (i=0; i<=colSize-1; i++) {
 				string strTemp = strArray[k, i];
 				strArray[k, i] = strArray[l, i];
 				strArray[l, i] = strTemp;
 			}
-			return objRet;
+			return null;
 		}//Exchange
 
 		/// <summary>
